@@ -49,7 +49,7 @@ Public Class MainFormTests
         IO.Directory.Delete(folder, True)
     End Sub
 
-    ' Clicks a menu item and answers the first dialogs modal dialogs it opens: the first gets
+    ' Clicks a menu item and answers as many modal dialogs as dialogs says: the first gets
     ' fileName in its name box when one is given, and each is closed with its accept button.
     ' A message box's text goes to messages.
     Private Sub Click(item As ToolStripMenuItem, dialogs As Integer, Optional fileName As String = Nothing)
