@@ -81,6 +81,8 @@ Public Class MainFormTests
     Private Sub Read(model As String, Optional messageBoxes As Integer = 0)
         Dim path = IO.Path.Combine(folder, "model.t2d")
         IO.File.WriteAllText(path, model)
+        ' Mono's dialog opens in the folder it last used, which an earlier test has deleted.
+        form.OpenFileDialog1.InitialDirectory = folder
         Click(form.読み込みRToolStripMenuItem, 1 + messageBoxes, path)
     End Sub
 
