@@ -87,6 +87,8 @@ Public Class tr2dMainForm
             fname = OpenFileDialog1.FileName
 
             ' ファイルのオープン
+            ' A load that failed part way may have left file 1 open.
+            FileClose(1)
             FileOpen(1, fname, OpenMode.Input)
 
             ' Input 1行目
@@ -94,9 +96,10 @@ Public Class tr2dMainForm
 
             n = 2 * np
 
+            ' tf, ifix and tf1 hold one entry a freedom; xx and yy one a joint.
             For i = 1 To n
-                tf(i) = 0.0# : ifix(i) = 0 : tf1(i) = 0.0# : aa(i) = 0.0#
-                xx(i) = 0.0# : yy(i) = 0.0#    'x,y座標
+                tf(i) = 0.0# : ifix(i) = 0 : tf1(i) = 0.0#
+                If i <= np Then aa(i) = 0.0# : xx(i) = 0.0# : yy(i) = 0.0#    'x,y座標
             Next i
 
             xmax = -100000 : ymax = -100000
@@ -202,6 +205,8 @@ Public Class tr2dMainForm
             PictureBox1.Invalidate()
 
             解析AToolStripMenuItem.Enabled = True
+            ' The displacements and stresses belong to the previous model until it is analysed.
+            表示編集EToolStripMenuItem.Enabled = False
         End If
 
     End Sub
@@ -361,6 +366,7 @@ Public Class tr2dMainForm
         ' The report goes to this name in the current working directory and is overwritten on each
         ' run.
         wk = "Tr2D-Results.txt"
+        FileClose(1)
         FileOpen(1, wk, OpenMode.Output)
 
         Print(1, "************************************************", vbCrLf)
@@ -540,6 +546,7 @@ Public Class tr2dMainForm
 
             g.DrawLine(dashPen, x3, y3, x4, y4)
         Next j
+        dashPen.Dispose() : blackPen.Dispose()
 
     End Sub
 
@@ -637,6 +644,7 @@ Public Class tr2dMainForm
             g.DrawLine(hPen, x2, y2, xB(2), yB(2))
 
         Next
+        p.Dispose() : hPen.Dispose()
 
         b = 0.02 * dxy
 

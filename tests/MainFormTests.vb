@@ -132,6 +132,12 @@ Public Class MainFormTests
         Assert.True(Pixels(Color.Black) > 0, "members")
         Assert.True(Pixels(Color.Red) > 0, "load arrow")
         Assert.True(Pixels(Color.Blue) > 0, "member numbers and supports")
+
+        ' More joints than half the limit: there are twice as many freedoms as joints.
+        Read("600,1,0,0" & String.Concat(Enumerable.Range(1, 600).Select(Function(i) $"{vbLf}{i},{i},{i Mod 2}")) & "
+1,1,2,2.05e5,1000
+""600 joints""")
+        Assert.True(form.解析AToolStripMenuItem.Enabled)
     End Sub
 
     <Fact>
