@@ -555,11 +555,11 @@ Public Class tr2dMainForm
         Dim p As Pen = New Pen(Color.Black, 2)
         Dim fontSize As Single = 0.009 * PictureBox1.Width   ' フォント　
         Dim i As Integer, j As Integer
-        Dim fx As Integer
+        Dim no As Integer
         Dim x1 As Single, y1 As Single, x2 As Single, y2 As Single
         Dim x3 As Single, y3 As Single, x4 As Single, y4 As Single
         Dim fmax As Single, b As Single, xA(2) As Single, yA(2) As Single, xB(2) As Single, yB(2) As Single
-        Dim fp As Single, elf As Single, tfx As Single, fxx As Single, fyy As Single
+        Dim fp As Single, fxx As Single, fyy As Single
 
 
         For i = 1 To np
@@ -597,9 +597,9 @@ Public Class tr2dMainForm
         ' fmax is the largest load component, so the largest arrow is b long. If every listed load
         ' is zero, fmax is zero and the arrow ends are not finite.
         For i = 1 To nf
-            fx = fxyno(i) : elf = tf1(2 * fx - 1) : tfx = tf1(2 * fx)
-            If Math.Abs(elf) > fmax Then fmax = Math.Abs(elf)
-            If Math.Abs(tfx) > fmax Then fmax = Math.Abs(tfx)
+            no = fxyno(i) : fxx = tf1(2 * no - 1) : fyy = tf1(2 * no)
+            If Math.Abs(fxx) > fmax Then fmax = Math.Abs(fxx)
+            If Math.Abs(fyy) > fmax Then fmax = Math.Abs(fyy)
         Next i
 
 
@@ -607,8 +607,8 @@ Public Class tr2dMainForm
         Dim hPen As New Pen(Color.Red, 2)
         ' 荷重を描く
         For i = 1 To nf
-            fx = fxyno(i) : fxx = tf1(2 * fx - 1) : fyy = tf1(2 * fx)
-            x3 = xx(fx) : y3 = yy(fx)
+            no = fxyno(i) : fxx = tf1(2 * no - 1) : fyy = tf1(2 * no)
+            x3 = xx(no) : y3 = yy(no)
 
             ' 荷重線終点
             x4 = x3 + b * fxx / fmax
