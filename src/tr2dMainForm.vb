@@ -78,7 +78,7 @@ Public Class tr2dMainForm
     '読み込み InputData
     Private Sub 読み込みRToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 読み込みRToolStripMenuItem.Click
         Dim i As Integer, no As Integer, i1 As Integer, j1 As Integer
-        Dim xk As Single, yk As Single, tf0 As Single, tu0 As Single, sx0 As Single, sy0 As Single
+        Dim xk As Single, yk As Single, fxx As Single, fyy As Single, sx0 As Single, sy0 As Single
 
         OpenFileDialog1.Filter = "データファイル(*.t2*)|*.t2*"
 
@@ -150,15 +150,15 @@ Public Class tr2dMainForm
             tfmax = 0.0#
 
             For i = 1 To nf
-                Input(1, no) : Input(1, tf0) : Input(1, tu0)
+                Input(1, no) : Input(1, fxx) : Input(1, fyy)
                 ' fxyno keeps the joint number of each load record for drawing the arrows.
                 fxyno(i) = no
-                tf(2 * no - 1) = tf0 : tf(2 * no) = tu0
+                tf(2 * no - 1) = fxx : tf(2 * no) = fyy
                 ' tf1 keeps the loads as read, since bound and gauss overwrite tf. The report and
                 ' the load arrows use tf1.
-                tf1(2 * no - 1) = tf0 : tf1(2 * no) = tu0 'ー　鉛直荷重　
-                If Math.Abs(tf0) > tfmax Then tfmax = Math.Abs(tf0)
-                If Math.Abs(tu0) > tfmax Then tfmax = Math.Abs(tu0)
+                tf1(2 * no - 1) = fxx : tf1(2 * no) = fyy 'ー　鉛直荷重　
+                If Math.Abs(fxx) > tfmax Then tfmax = Math.Abs(fxx)
+                If Math.Abs(fyy) > tfmax Then tfmax = Math.Abs(fyy)
             Next i
 
             Input(1, name0)
