@@ -786,7 +786,7 @@ Public Class tr2dMainForm
         Dim barY As Integer = 20  ' バーの開始位置Y
         Dim barWidth As Integer = 20
         Dim barHeight As Integer = 10
-        Dim stepHeight As Single = stressRange / 9
+        Dim stressStep As Single = stressRange / 9
 
         ' Swatches go top to bottom from bin 9 to bin 0, labelled evenly from maxStress down to
         ' minStress. They are drawn under the pan and zoom transform, so the legend moves with the
@@ -796,7 +796,7 @@ Public Class tr2dMainForm
             g.FillRectangle(New SolidBrush(colors(index)), barX, barY + i * (barHeight + 4), barWidth, barHeight)
 
             ' ラベル（応力値）
-            Dim value As Single = minStress + index * stepHeight
+            Dim value As Single = minStress + index * stressStep
             g.DrawString(Format(value, "0.000E+00"), New Font("Arial", 8), Brushes.Black, barX + barWidth + 5, barY + i * (barHeight + 4) - 3)
         Next
 
