@@ -445,13 +445,12 @@ Public Class tr2dMainForm
         ' largest magnitude. >= makes a tie pick the later member.
         sgmax = -1.0E+20
         For i = 1 To ne
-            ' j1 is the start joint and i1 the end joint, so the differences are end minus start,
-            ' as in maketk.
-            j1 = ii(i) : i1 = jj(i)
-            elb = tu(2 * i1 - 1) - tu(2 * j1 - 1)     'delta u
-            elr = tu(2 * i1) - tu(2 * j1)            'delta v
-            dx = xx(i1) - xx(j1)
-            dy = yy(i1) - yy(j1)
+            ' The differences are end minus start, as in maketk.
+            i1 = ii(i) : j1 = jj(i)
+            elb = tu(2 * j1 - 1) - tu(2 * i1 - 1)     'delta u
+            elr = tu(2 * j1) - tu(2 * i1)            'delta v
+            dx = xx(j1) - xx(i1)
+            dy = yy(j1) - yy(i1)
             elen = Math.Sqrt(dx ^ 2 + dy ^ 2)
             ssx = dx / elen
             ssy = dy / elen
