@@ -360,7 +360,7 @@ Public Class tr2dMainForm
         Dim i1 As Integer, j1 As Integer, emx As Single
         Dim dpx As Integer
         Dim ssx As Single, ssy As Single, elen As Single
-        Dim dx As Single, dy As Single, dxy As Single
+        Dim dx As Single, dy As Single, disp As Single
         Dim sgmax As Single
 
         ' The report goes to this name in the current working directory and is overwritten on each
@@ -430,10 +430,10 @@ Public Class tr2dMainForm
 
         For i = 1 To np
             Print(1, Space(2) & i, Format(tu(2 * i - 1), "0.0000e+00"), Format(tu(2 * i), "0.0000e+00"), vbCrLf)
-            dxy = Math.Sqrt(tu(2 * i - 1) ^ 2 + tu(2 * i) ^ 2)
+            disp = Math.Sqrt(tu(2 * i - 1) ^ 2 + tu(2 * i) ^ 2)
             ' Ties pick the later joint. With np = 0, dpx stays 0.
-            If Math.Abs(dxy) >= Math.Abs(emx) Then
-                emx = dxy : dpx = i
+            If Math.Abs(disp) >= Math.Abs(emx) Then
+                emx = disp : dpx = i
             End If
         Next i
 
